@@ -1,0 +1,1 @@
+Placeholder for the CoCut macro for CorelDRAW (version 10); stands in for the maker's file.
