@@ -30,15 +30,14 @@ Public Class Machine
         End Using
     End Sub
 
-    ''' <summary>A product under HKCR\Almebex; returns its program file, made only when it exists.</summary>
-    Public Function Product(ByVal key As String, Optional ByVal productName As String = Nothing, Optional ByVal exists As Boolean = True) As String
+    ''' <summary>A product under HKCR\Almebex, with its program file unless exists is False.</summary>
+    Public Sub Product(ByVal key As String, Optional ByVal productName As String = Nothing, Optional ByVal exists As Boolean = True)
         Dim home = Folder("Almebex/" & key)
         Seed(Registry.ClassesRoot, "Almebex\" & key & "\home", "", home)
         Seed(Registry.ClassesRoot, "Almebex\" & key & "\app", "", "cut.exe")
         If productName IsNot Nothing Then Seed(Registry.ClassesRoot, "Almebex\" & key & "\Setup", "ProductName", productName)
         If exists Then File.WriteAllText(home & "/cut.exe", "")
-        Return home & "/cut.exe"
-    End Function
+    End Sub
 
     ''' <summary>A product as the installers take it, its program file in a folder whose name has a space.</summary>
     Public Function App(ByVal name As String, Optional ByVal type As HelperClass.AlmebexAppType = HelperClass.AlmebexAppType.EUROCUT) As AlmebexApp
