@@ -77,7 +77,7 @@ Public Class InstallerTests
         Using m As New Machine
             Dim full = m.AutoCad("AUTOCAD\R17.0"), lt = m.AutoCad("AUTOCAD LT\R12")
             Dim app = m.App("Cut Pro")
-            Dim folder = Path.GetDirectoryName(app.Path)
+            Dim folder = Path.GetDirectoryName(app.Path), slashed = folder.Replace("\", "/")
             Call New AutoCAD().DoInstall(app)
 
             For Each root In {full, lt}
@@ -87,8 +87,8 @@ Public Class InstallerTests
             Next
             Dim menu = File.ReadAllText(full & "Support/corun.mnu"), menuLT = File.ReadAllText(lt & "Support/corun.mnu")
             Assert.Contains("[Objekte an Cut Pro übergeben (Plot)...]^C^C^P(command ""_-PLOT"" ""_Y"" ""Model"" ""Cocut2000""", menu)
-            Assert.Contains("""_Y"" """ & folder.Replace("\", "/") & "/CoRun.plt"" ""_Y"" ""_Y"")", menu)
-            Assert.Contains("[Objekte an Cut Pro übergeben (Plot)...]^C^C^P-PLOT _Y; cocut2000.pc3;User;_M;_P;;;1:1;;;;;;_Y """ & folder.Replace("\", "/") & "/CoRun.plt"";_Y;_Y;;", menuLT)
+            Assert.Contains("""_Y"" """ & slashed & "/CoRun.plt"" ""_Y"" ""_Y"")", menu)
+            Assert.Contains("[Objekte an Cut Pro übergeben (Plot)...]^C^C^P-PLOT _Y; cocut2000.pc3;User;_M;_P;;;1:1;;;;;;_Y """ & slashed & "/CoRun.plt"";_Y;_Y;;", menuLT)
             Assert.DoesNotContain("(command", menuLT)
 
             Dim watch = File.ReadAllLines(folder & "/watch.ini")

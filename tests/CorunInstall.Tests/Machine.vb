@@ -69,9 +69,10 @@ Public Class Machine
 
     ''' <summary>key is e.g. "AUTOCAD\R17.0" or "AUTOCAD LT\R12"; returns the root folder, ending in a separator.</summary>
     Public Function AutoCad(ByVal key As String) As String
-        Dim rootFolder = Folder(key.Replace("\", "_")) & "/"
-        Folder(key.Replace("\", "_") & "/Plotters/PMP Files")
-        Folder(key.Replace("\", "_") & "/Support")
+        Dim relative = key.Replace("\", "_")
+        Dim rootFolder = Folder(relative) & "/"
+        Folder(relative & "/Plotters/PMP Files")
+        Folder(relative & "/Support")
         Seed(Registry.CurrentUser, "Software\Autodesk\" & key, "CurVer", "ACAD-5001:409")
         Seed(Registry.CurrentUser, "Software\Autodesk\" & key & "\ACAD-5001:409", "RoamableRootFolder", rootFolder)
         Return rootFolder
