@@ -38,10 +38,10 @@ Public Class HelperClass
     ''' Auto passes strings as Unicode on Windows NT systems; the file name must be a full path, and
     ''' the nonzero success result goes unchecked by callers.
     ''' </summary>
-    Public Declare Auto Function WritePrivateProfileString Lib "Kernel32" Alias "WritePrivateProfileString" (ByVal lpAppName As String, _
-               ByVal lpKeyName As String, _
-               ByVal lpString As String, _
-               ByVal lpFileName As String) As Integer
+    Public Declare Auto Function WritePrivateProfileString Lib "Kernel32" Alias "WritePrivateProfileString" (<MarshalAs(UnmanagedType.LPTStr)> ByVal lpAppName As String, _
+               <MarshalAs(UnmanagedType.LPTStr)> ByVal lpKeyName As String, _
+               <MarshalAs(UnmanagedType.LPTStr)> ByVal lpString As String, _
+               <MarshalAs(UnmanagedType.LPTStr)> ByVal lpFileName As String) As Integer
 
     ''' <summary>
     ''' Returns DefaultValue when the key or value is missing or cannot be read; a missing key

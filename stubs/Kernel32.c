@@ -1,5 +1,6 @@
 /* Stand-in for the host's Kernel32: WritePrivateProfileString, the one call the installers make,
-   built as libKernel32.so for Mono. The INI work is done by GLib's key files. */
+   built as libKernel32.so for Mono. The INI work is done by GLib's key files; a NULL value
+   removes the key, as the host does. */
 #include <glib.h>
 
 int WritePrivateProfileString(const char *section, const char *key, const char *value, const char *file)
@@ -11,7 +12,10 @@ int WritePrivateProfileString(const char *section, const char *key, const char *
     /* The callers join paths with backslashes. A missing file starts empty. */
     g_strdelimit(path, "\\", '/');
     g_key_file_load_from_file(ini, path, G_KEY_FILE_KEEP_COMMENTS, NULL);
-    g_key_file_set_value(ini, section, key, value);
+    if (value)
+        g_key_file_set_value(ini, section, key, value);
+    else
+        g_key_file_remove_key(ini, section, key, NULL);
     ok = g_key_file_save_to_file(ini, path, NULL);
     g_key_file_free(ini);
     g_free(path);
