@@ -119,6 +119,19 @@ Public Class WindowTests
     End Sub
 
     <Fact>
+    Public Sub InstallWithNoProductRemovesTheProductsSettingsFromAnEarlierInstall()
+        Using m As New Machine
+            Dim tools = m.Illustrator("12")
+            File.WriteAllText(tools & "/autoexp.ini", "[SETTINGS]" & vbLf & "Path=C:\old\cut.exe" & vbLf & "CATEGORY=Old" & vbLf)
+            Using f = Open()
+                Assert.Contains("- Adobe Illustrator CS 2" & vbCrLf, Install(f))
+                Assert.Equal(Machine.Embedded("autoexp12.aip"), File.ReadAllText(tools & "/autoexp.aip"))
+                Assert.Equal({"[SETTINGS]", "Name=Auto-Export"}, File.ReadAllLines(tools & "/autoexp.ini").Where(Function(l) l <> ""))
+            End Using
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub CoCutGetsNoAutoCadAndNoPaintNet()
         Using m As New Machine
             m.Product("CoCut Std")
