@@ -126,7 +126,7 @@ Public Class WindowTests
             Using f = Open()
                 Assert.Contains("- Adobe Illustrator CS 2" & vbCrLf, Install(f))
                 Assert.Equal(Machine.Embedded("autoexp12.aip"), File.ReadAllText(tools & "/autoexp.aip"))
-                Assert.Equal({"[SETTINGS]", "Name=Auto-Export"}, File.ReadAllLines(tools & "/autoexp.ini").Where(Function(l) l <> ""))
+                Assert.Equal({"[SETTINGS]", "Name=Auto-Export"}, File.ReadAllLines(tools & "/autoexp.ini"))
             End Using
         End Using
     End Sub
