@@ -89,9 +89,11 @@ Public Class CorelDraw
                 tmpStr = tmpStr.Replace(Chr(34), "")
                 tmpStr = System.IO.Path.GetDirectoryName(tmpStr)
 
-                ' Assumes the directory ends in the 9-character "\Programs"; a shorter path throws
-                ' here. Example: "C:\Corel\Programs" becomes "C:\Corel", then "C:\Corel\Draw\GMS".
-                tmpStr = tmpStr.Substring(0, tmpStr.Length - 9) ' Remove \Programs from path
+                ' A directory ending in the 9-character "\Programs" loses it, any other stays as it
+                ' is. Example: "C:\Corel\Programs" becomes "C:\Corel", then "C:\Corel\Draw\GMS".
+                If tmpStr.EndsWith(Path.DirectorySeparatorChar & "Programs", StringComparison.OrdinalIgnoreCase) Then
+                    tmpStr = tmpStr.Substring(0, tmpStr.Length - 9) ' Remove \Programs from path
+                End If
                 tmpStr = tmpStr & "\Draw\GMS"
 
                 ' Path stays "" when the GMS folder is missing, so DoInstall's Directory.Exists

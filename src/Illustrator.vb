@@ -99,11 +99,15 @@ Public Class Illustrator
             buf = HelperClass.ReadRegSetting(HelperClass.RegKeys.HKEY_CLASSES_ROOT, MyPlugins(i).RegKey, "", "")
             If Not buf = "" Then
                 ' Example: "X:\dir\app.exe" "%1" loses the placeholder and quotes, leaving
-                ' X:\dir\app.exe plus a trailing space, whose directory is X:\dir.
+                ' X:\dir\app.exe plus a trailing space, whose directory is X:\dir. A program in
+                ' "\Support Files\Contents\Windows" (31 characters) has the install folder above it;
+                ' one anywhere else sits in the install folder itself.
                 buf = buf.Replace("%1", "")
                 buf = buf.Replace("""", "")
                 buf = Path.GetDirectoryName(buf)
-                buf = buf.Substring(0, buf.Length - 31)
+                If buf.EndsWith(Path.DirectorySeparatorChar & Path.Combine("Support Files", "Contents", "Windows"), StringComparison.OrdinalIgnoreCase) Then
+                    buf = buf.Substring(0, buf.Length - 31)
+                End If
                 If System.IO.Directory.Exists(buf) Then
                     ' Candidate folders are tried in this fixed order and the first existing one
                     ' wins.

@@ -26,10 +26,13 @@ Public Class InstallerTests
     <InlineData(HelperClass.AlmebexAppType.EUROCUT_WITHOUT_AC, "CoRun13.gms")>
     Public Sub CorelDrawGetsTheMacroOfTheProductsType(ByVal type As HelperClass.AlmebexAppType, ByVal macro As String)
         Using m As New Machine
-            Dim gms = m.Corel("13")
+            Dim gms = m.Corel("13"), gms12 = m.Folder("Corel12/Draw/GMS")
+            ' A program outside a Programs folder sits in the install folder itself.
+            Machine.Seed(Registry.ClassesRoot, "CorelDRAW.CMX.12\shell\Open\command", "", """" & m.Root & "/Corel12/CorelDRW.exe"" ""%1""")
             Call New CorelDraw().DoInstall(m.App("Cut", type))
             Assert.Equal({macro}, Directory.GetFiles(gms).Select(AddressOf Path.GetFileName))
             Assert.Equal(Machine.Embedded(macro), File.ReadAllText(gms & "/" & macro))
+            Assert.Equal({macro.Replace("13", "12")}, Directory.GetFiles(gms12).Select(AddressOf Path.GetFileName))
         End Using
     End Sub
 
@@ -48,7 +51,9 @@ Public Class InstallerTests
     <Fact>
     Public Sub AVersionWithInstallOffIsSkippedEachIsReportedAndAReinstallReplacesTheSettings()
         Using m As New Machine
-            Dim cs2 = m.Illustrator("12"), cs3 = m.Illustrator("13")
+            Dim cs2 = m.Illustrator("12"), cs3 = m.Illustrator("13"), ai10 = m.Folder("AI10/Plug-ins/Tools")
+            ' A program outside Support Files\Contents\Windows sits in the install folder itself.
+            Machine.Seed(Registry.ClassesRoot, "Adobe.Illustrator.10\shell\open\command", "", """" & m.Root & "/AI10/Illustrator.exe"" ""%1""")
             Dim ai As New Illustrator, log As New List(Of String), setup As New List(Of String), installed As New List(Of String)
             AddHandler ai.WriteLog, AddressOf log.Add
             AddHandler ai.WriteSetupIni, Sub(section, name, value) setup.Add(section & "/" & name & "=" & value)
@@ -60,11 +65,12 @@ Public Class InstallerTests
 
             ai.DoInstall(m.App("First"))
             Assert.False(File.Exists(cs3 & "/autoexp.aip"))
-            Assert.Equal({"Adobe Illustrator 8: Not found", "Adobe Illustrator 9: Not found", "Adobe Illustrator 10: Not found",
+            Assert.True(File.Exists(ai10 & "/autoexp.aip"))
+            Assert.Equal({"Adobe Illustrator 8: Not found", "Adobe Illustrator 9: Not found", "Adobe Illustrator 10: " & plugins(2).Path & "\autoexp.aip",
                           "Adobe Illustrator CS: Not found", "Adobe Illustrator CS 2: " & found & "\autoexp.aip",
                           "Adobe Illustrator CS 3: Not found", "Adobe Illustrator CS 4: Not found"}, log)
-            Assert.Equal({"COMPONENTS/AI12=1", "COMPONENTS/AI12_PLUGIN_DIR=" & found}, setup)
-            Assert.Equal({"Adobe Illustrator CS 2"}, installed)
+            Assert.Equal({"COMPONENTS/AI10=1", "COMPONENTS/AI10_PLUGIN_DIR=" & plugins(2).Path, "COMPONENTS/AI12=1", "COMPONENTS/AI12_PLUGIN_DIR=" & found}, setup)
+            Assert.Equal({"Adobe Illustrator 10", "Adobe Illustrator CS 2"}, installed)
 
             Dim second = m.App("Second")
             ai.DoInstall(second)
