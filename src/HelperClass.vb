@@ -100,9 +100,9 @@ Public Class HelperClass
                     MyKey = Registry.CurrentConfig.CreateSubKey(KeyName)
             End Select
 
-            ' Numeric text is stored as a DWORD, so "1" becomes 1 rather than a string; "1.5"
-            ' rounds to 2.
-            If IsNumeric(Value) Then
+            ' Whole-number text is stored as a DWORD, so "1" becomes 1 rather than a string; other
+            ' text, "1.5" included, stays a string.
+            If IsNumeric(Value) AndAlso CDbl(Value) = CInt(Value) Then
                 MyKey.SetValue(SubKeyRef, CInt(Value))
             Else
                 MyKey.SetValue(SubKeyRef, Value)
@@ -127,9 +127,10 @@ Public Class HelperClass
     ''' so callers carry on with their next steps.
     ''' </summary>
     Public Shared Sub ExtractRessources(ByVal ResName As String, ByVal DestPath As String)
+        Dim DestFile As System.IO.FileStream = Nothing
+        Dim ResReader As System.IO.Stream = Nothing
         Try
-            Dim DestFile As System.IO.FileStream = New System.IO.FileStream(DestPath, System.IO.FileMode.Create)
-            Dim ResReader As System.IO.Stream
+            DestFile = New System.IO.FileStream(DestPath, System.IO.FileMode.Create)
             Dim ResFiles As Assembly
             Dim BytesOut() As Byte
 
@@ -143,6 +144,9 @@ Public Class HelperClass
 
         Catch ex As Exception
             MsgBox(ex.Message.ToString & vbCrLf & DestPath, MsgBoxStyle.Critical)
+        Finally
+            If Not DestFile Is Nothing Then DestFile.Close()
+            If Not ResReader Is Nothing Then ResReader.Close()
         End Try
     End Sub
 
