@@ -26,9 +26,8 @@ Public Class InstallerTests
     <InlineData(HelperClass.AlmebexAppType.EUROCUT_WITHOUT_AC, "CoRun13.gms")>
     Public Sub CorelDrawGetsTheMacroOfTheProductsType(ByVal type As HelperClass.AlmebexAppType, ByVal macro As String)
         Using m As New Machine
-            Dim gms = m.Corel("13"), gms12 = m.Folder("Corel12/Draw/GMS")
             ' A program outside a Programs folder sits in the install folder itself.
-            Machine.Seed(Registry.ClassesRoot, "CorelDRAW.CMX.12\shell\Open\command", "", """" & m.Root & "/Corel12/CorelDRW.exe"" ""%1""")
+            Dim gms = m.Corel("13"), gms12 = m.Corel("12", "")
             Call New CorelDraw().DoInstall(m.App("Cut", type))
             Assert.Equal({macro}, Directory.GetFiles(gms).Select(AddressOf Path.GetFileName))
             Assert.Equal(Machine.Embedded(macro), File.ReadAllText(gms & "/" & macro))
@@ -51,9 +50,8 @@ Public Class InstallerTests
     <Fact>
     Public Sub AVersionWithInstallOffIsSkippedEachIsReportedAndAReinstallReplacesTheSettings()
         Using m As New Machine
-            Dim cs2 = m.Illustrator("12"), cs3 = m.Illustrator("13"), ai10 = m.Folder("AI10/Plug-ins/Tools")
             ' A program outside Support Files\Contents\Windows sits in the install folder itself.
-            Machine.Seed(Registry.ClassesRoot, "Adobe.Illustrator.10\shell\open\command", "", """" & m.Root & "/AI10/Illustrator.exe"" ""%1""")
+            Dim cs2 = m.Illustrator("12"), cs3 = m.Illustrator("13"), ai10 = m.Illustrator("10", "")
             Dim ai As New Illustrator, log As New List(Of String), setup As New List(Of String), installed As New List(Of String)
             AddHandler ai.WriteLog, AddressOf log.Add
             AddHandler ai.WriteSetupIni, Sub(section, name, value) setup.Add(section & "/" & name & "=" & value)

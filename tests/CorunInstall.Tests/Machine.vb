@@ -47,14 +47,14 @@ Public Class Machine
     End Function
 
     ''' <summary>Returns the macro folder Draw\GMS.</summary>
-    Public Function Corel(ByVal nr As String) As String
-        Seed(Registry.ClassesRoot, "CorelDRAW.CMX." & nr & "\shell\Open\command", "", """" & Folder("Corel" & nr & "/Programs") & "/CorelDRW.exe"" ""%1""")
+    Public Function Corel(ByVal nr As String, Optional ByVal programFolder As String = "/Programs") As String
+        Seed(Registry.ClassesRoot, "CorelDRAW.CMX." & nr & "\shell\Open\command", "", """" & Folder("Corel" & nr & programFolder) & "/CorelDRW.exe"" ""%1""")
         Return Folder("Corel" & nr & "/Draw/GMS")
     End Function
 
     ''' <summary>Returns the plug-in folder Plug-ins\Tools.</summary>
-    Public Function Illustrator(ByVal nr As String) As String
-        Seed(Registry.ClassesRoot, "Adobe.Illustrator." & nr & "\shell\open\command", "", """" & Folder("AI" & nr & "/Support Files/Contents/Windows") & "/Illustrator.exe"" ""%1""")
+    Public Function Illustrator(ByVal nr As String, Optional ByVal programFolder As String = "/Support Files/Contents/Windows") As String
+        Seed(Registry.ClassesRoot, "Adobe.Illustrator." & nr & "\shell\open\command", "", """" & Folder("AI" & nr & programFolder) & "/Illustrator.exe"" ""%1""")
         Return Folder("AI" & nr & "/Plug-ins/Tools")
     End Function
 
