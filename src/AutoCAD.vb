@@ -1,9 +1,7 @@
 Imports Microsoft.VisualBasic
-Imports Microsoft.VisualBasic.CompilerServices
 Imports Microsoft.Win32
 Imports System.Text
 Imports System.Diagnostics
-Imports System.Runtime.InteropServices
 Imports System.IO
 
 ''' <summary>
@@ -172,7 +170,6 @@ Public Class AutoCAD
     Private Sub SearchPluginPath()
         Dim strAutoCADPaths As String = ""
         Dim curVer As String = ""
-        curVer = ""
         Dim i As Integer
         For i = 0 To MyPlugins.Length - 1
             ' With no CurVer value, the second read targets RegKey plus a trailing backslash. If
@@ -189,7 +186,6 @@ Public Class AutoCAD
     Private Sub Install()
         Dim strPlotVerz As String = ""
         Dim strCorunVerz As String = ""
-        Dim bAnyfound As Boolean = False
 
         Dim i As Integer
         For i = 0 To MyPlugins.Length - 1
@@ -266,7 +262,6 @@ Public Class AutoCAD
     Private Sub SearchPluginPathLT()
         Dim strAutoCADPaths As String = ""
         Dim curVer As String = ""
-        curVer = ""
 
         Dim i As Integer
         For i = 0 To MyPluginsLT.Length - 1
@@ -282,7 +277,6 @@ Public Class AutoCAD
     Private Sub InstallLT()
         Dim strPlotVerz As String = ""
         Dim strCorunVerz As String = ""
-        Dim bAnyfound As Boolean = False
 
         Dim i As Integer
         For i = 0 To MyPluginsLT.Length - 1
@@ -358,34 +352,21 @@ Public Class AutoCAD
         ' All values go into watch.ini next to the program. FileToWatch must name the same files
         ' the menu macros write, and AppStart passes that file to the program as its argument.
         Dim strPluginPath As String = Path.GetDirectoryName(curAlmebex.Path)
-        Dim sValue As String
-        sValue = strPluginPath & "\watch.ini"
-        HelperClass.WritePrivateProfileString("WatchSettings", "CutDirect", "0", sValue)
-        sValue = strPluginPath & "\watch.ini"
-        HelperClass.WritePrivateProfileString("WatchSettings", "FrameClass", "COCUT_Frame", sValue)
-        sValue = strPluginPath & "\watch.ini"
-        HelperClass.WritePrivateProfileString("WatchSettings", "CheckBoxCount", "2", sValue)
-        sValue = strPluginPath & "\watch.ini"
-        HelperClass.WritePrivateProfileString("WatchSettings", "CB_ID_1", "38", sValue)
-        sValue = strPluginPath & "\watch.ini"
-        HelperClass.WritePrivateProfileString("WatchSettings", "CB_Val_1", "0", sValue)
-        sValue = strPluginPath & "\watch.ini"
-        HelperClass.WritePrivateProfileString("WatchSettings", "Time", "1000", sValue)
-        sValue = strPluginPath & "\watch.ini"
-        HelperClass.WritePrivateProfileString("CoRun_PLT", "AppStart", curAlmebex.Path & " " & strPluginPath & "\CoRun.plt", sValue)
-        sValue = strPluginPath & "\watch.ini"
-        HelperClass.WritePrivateProfileString("CoRun_PLT", "FileToWatch", strPluginPath & "\CoRun.plt", sValue)
-        sValue = strPluginPath & "\watch.ini"
-        HelperClass.WritePrivateProfileString("CoRun_PLT", "CODE", "eurocut.ini", sValue)
-        sValue = strPluginPath & "\watch.ini"
-        HelperClass.WritePrivateProfileString("CoRun_DXF", "AppStart", curAlmebex.Path & " " & strPluginPath & "\CoRun.dxf", sValue)
-        sValue = strPluginPath & "\watch.ini"
-        HelperClass.WritePrivateProfileString("CoRun_DXF", "FileToWatch", strPluginPath & "\CoRun.dxf", sValue)
-        sValue = strPluginPath & "\watch.ini"
-        HelperClass.WritePrivateProfileString("CoRun_DXF", "CODE", "eurocut.ini", sValue)
-        sValue = strPluginPath & "\watch.ini"
+        Dim strWatchIni As String = strPluginPath & "\watch.ini"
+        HelperClass.WritePrivateProfileString("WatchSettings", "CutDirect", "0", strWatchIni)
+        HelperClass.WritePrivateProfileString("WatchSettings", "FrameClass", "COCUT_Frame", strWatchIni)
+        HelperClass.WritePrivateProfileString("WatchSettings", "CheckBoxCount", "2", strWatchIni)
+        HelperClass.WritePrivateProfileString("WatchSettings", "CB_ID_1", "38", strWatchIni)
+        HelperClass.WritePrivateProfileString("WatchSettings", "CB_Val_1", "0", strWatchIni)
+        HelperClass.WritePrivateProfileString("WatchSettings", "Time", "1000", strWatchIni)
+        HelperClass.WritePrivateProfileString("CoRun_PLT", "AppStart", curAlmebex.Path & " " & strPluginPath & "\CoRun.plt", strWatchIni)
+        HelperClass.WritePrivateProfileString("CoRun_PLT", "FileToWatch", strPluginPath & "\CoRun.plt", strWatchIni)
+        HelperClass.WritePrivateProfileString("CoRun_PLT", "CODE", "eurocut.ini", strWatchIni)
+        HelperClass.WritePrivateProfileString("CoRun_DXF", "AppStart", curAlmebex.Path & " " & strPluginPath & "\CoRun.dxf", strWatchIni)
+        HelperClass.WritePrivateProfileString("CoRun_DXF", "FileToWatch", strPluginPath & "\CoRun.dxf", strWatchIni)
+        HelperClass.WritePrivateProfileString("CoRun_DXF", "CODE", "eurocut.ini", strWatchIni)
         ' Only the DXF section sets DeleteFile.
-        HelperClass.WritePrivateProfileString("CoRun_DXF", "DeleteFile", "1", sValue)
+        HelperClass.WritePrivateProfileString("CoRun_DXF", "DeleteFile", "1", strWatchIni)
     End Sub
 #End Region
 End Class
