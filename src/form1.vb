@@ -67,45 +67,25 @@ Public Class Form1
         Next
 
         ' Register Events
-        Dim myWriteLogEvent As New CorelDraw.WriteLogEventHandler(AddressOf WriteLog)
-        Dim myWriteSetupIniEvent As New CorelDraw.WriteSetupIniEventHandler(AddressOf WriteSetupIni)
-        Dim myPluginInstalled As New CorelDraw.PluginInstalledEventHandler(AddressOf PluginInstalled)
+        AddHandler CD.WriteLog, AddressOf WriteLog
+        AddHandler CD.WriteSetupIni, AddressOf WriteSetupIni
+        AddHandler CD.PluginInstalled, AddressOf PluginInstalled
 
-        AddHandler CD.WriteLog, myWriteLogEvent
-        AddHandler CD.WriteSetupIni, myWriteSetupIniEvent
-        AddHandler CD.PluginInstalled, myPluginInstalled
+        AddHandler AI.WriteLog, AddressOf WriteLog
+        AddHandler AI.WriteSetupIni, AddressOf WriteSetupIni
+        AddHandler AI.PluginInstalled, AddressOf PluginInstalled
 
-        Dim myAIWriteLogEvent As New Illustrator.WriteLogEventHandler(AddressOf WriteLog)
-        Dim myAIWriteSetupIniEvent As New Illustrator.WriteSetupIniEventHandler(AddressOf WriteSetupIni)
-        Dim myAIPluginInstalled As New Illustrator.PluginInstalledEventHandler(AddressOf PluginInstalled)
+        AddHandler FH.WriteLog, AddressOf WriteLog
+        AddHandler FH.WriteSetupIni, AddressOf WriteSetupIni
+        AddHandler FH.PluginInstalled, AddressOf PluginInstalled
 
-        AddHandler AI.WriteLog, myAIWriteLogEvent
-        AddHandler AI.WriteSetupIni, myAIWriteSetupIniEvent
-        AddHandler AI.PluginInstalled, myAIPluginInstalled
+        AddHandler ACAD.WriteLog, AddressOf WriteLog
+        AddHandler ACAD.WriteSetupIni, AddressOf WriteSetupIni
+        AddHandler ACAD.PluginInstalled, AddressOf PluginInstalled
 
-        Dim myFHWriteLogEvent As New Freehand.WriteLogEventHandler(AddressOf WriteLog)
-        Dim myFHWriteSetupIniEvent As New Freehand.WriteSetupIniEventHandler(AddressOf WriteSetupIni)
-        Dim myFHPluginInstalled As New Freehand.PluginInstalledEventHandler(AddressOf PluginInstalled)
-
-        AddHandler FH.WriteLog, myFHWriteLogEvent
-        AddHandler FH.WriteSetupIni, myFHWriteSetupIniEvent
-        AddHandler FH.PluginInstalled, myFHPluginInstalled
-
-        Dim myACADWriteLogEvent As New AutoCAD.WriteLogEventHandler(AddressOf WriteLog)
-        Dim myACADWriteSetupIniEvent As New AutoCAD.WriteSetupIniEventHandler(AddressOf WriteSetupIni)
-        Dim myACADPluginInstalled As New AutoCAD.PluginInstalledEventHandler(AddressOf PluginInstalled)
-
-        AddHandler ACAD.WriteLog, myACADWriteLogEvent
-        AddHandler ACAD.WriteSetupIni, myACADWriteSetupIniEvent
-        AddHandler ACAD.PluginInstalled, myACADPluginInstalled
-
-        Dim myPAINTNETWriteLogEvent As New PaintNet.WriteLogEventHandler(AddressOf WriteLog)
-        Dim myPAINTNETWriteSetupIniEvent As New PaintNet.WriteSetupIniEventHandler(AddressOf WriteSetupIni)
-        Dim myPAINTNETPluginInstalled As New PaintNet.PluginInstalledEventHandler(AddressOf PluginInstalled)
-
-        AddHandler PAINTNET.WriteLog, myPAINTNETWriteLogEvent
-        AddHandler PAINTNET.WriteSetupIni, myPAINTNETWriteSetupIniEvent
-        AddHandler PAINTNET.PluginInstalled, myPAINTNETPluginInstalled
+        AddHandler PAINTNET.WriteLog, AddressOf WriteLog
+        AddHandler PAINTNET.WriteSetupIni, AddressOf WriteSetupIni
+        AddHandler PAINTNET.PluginInstalled, AddressOf PluginInstalled
 
         ' GetCommandLineArgs puts the program path at index 0, so three keyword/value pairs make
         ' seven elements, as in "setup.exe name X path Y type 1". Seven or more elements choose
