@@ -134,7 +134,7 @@ Public Class CorelDraw
                                                       curPath & "\CoRun" & MyPlugins(i).VersionNr & ".gms")
 
                         RaiseEvent WriteLog(MyPlugins(i).VersionName & ": " & curPath & "\CoRun" & MyPlugins(i).VersionNr & ".gms")
-                        RaiseEvent WriteSetupIni("COMPONENTS", "CORUN" & MyPlugins(i).VersionNr & "", "1")
+                        RaiseEvent WriteSetupIni("COMPONENTS", "CORUN" & MyPlugins(i).VersionNr, "1")
                         RaiseEvent WriteSetupIni("COMPONENTS", "CORUN" & MyPlugins(i).VersionNr & "DIR", curPath)
 
                     End If
@@ -151,7 +151,7 @@ Public Class CorelDraw
                         RaiseEvent WriteLog(MyPlugins(i).VersionName & ": " & curPath & "\CoCut" & MyPlugins(i).VersionNr & "Prof.gms")
                         ' CoCut and CoCut Pro write the same COCUT keys, so the setup settings do
                         ' not tell them apart.
-                        RaiseEvent WriteSetupIni("COMPONENTS", "COCUT" & MyPlugins(i).VersionNr & "", "1")
+                        RaiseEvent WriteSetupIni("COMPONENTS", "COCUT" & MyPlugins(i).VersionNr, "1")
                         RaiseEvent WriteSetupIni("COMPONENTS", "COCUT" & MyPlugins(i).VersionNr & "DIR", curPath)
 
                     End If
@@ -166,7 +166,7 @@ Public Class CorelDraw
                                                       curPath & "\CoCut" & MyPlugins(i).VersionNr & ".gms")
 
                         RaiseEvent WriteLog(MyPlugins(i).VersionName & ": " & curPath & "\CoCut" & MyPlugins(i).VersionNr & ".gms")
-                        RaiseEvent WriteSetupIni("COMPONENTS", "COCUT" & MyPlugins(i).VersionNr & "", "1")
+                        RaiseEvent WriteSetupIni("COMPONENTS", "COCUT" & MyPlugins(i).VersionNr, "1")
                         RaiseEvent WriteSetupIni("COMPONENTS", "COCUT" & MyPlugins(i).VersionNr & "DIR", curPath)
 
                     End If

@@ -107,7 +107,7 @@ Public Class Freehand
                 HelperClass.ExtractRessources("CorunInstall.ECX.X32", Path & "\Ecx.x32")
                 WriteEcx(Path)
                 RaiseEvent WriteLog(MyPlugins(i).VersionName & ": " & Path & "\Ecx.x32")
-                RaiseEvent WriteSetupIni("COMPONENTS", "FH" & MyPlugins(i).VersionNr & "", "1")
+                RaiseEvent WriteSetupIni("COMPONENTS", "FH" & MyPlugins(i).VersionNr, "1")
                 RaiseEvent WriteSetupIni("COMPONENTS", "FH" & MyPlugins(i).VersionNr & "_PLUGIN_DIR", Path)
                 RaiseEvent PluginInstalled(MyPlugins(i).VersionName)
             Else

@@ -143,7 +143,7 @@ Public Class HelperClass
             DestFile.Close()
 
         Catch ex As Exception
-            MsgBox(ex.Message.ToString & vbCrLf & DestPath, MsgBoxStyle.Critical)
+            MsgBox(ex.Message & vbCrLf & DestPath, MsgBoxStyle.Critical)
         Finally
             If Not DestFile Is Nothing Then DestFile.Close()
             If Not ResReader Is Nothing Then ResReader.Close()

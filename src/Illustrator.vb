@@ -148,7 +148,7 @@ Public Class Illustrator
                 HelperClass.ExtractRessources("CorunInstall.autoexp" & MyPlugins(i).VersionNr & ".aip", Path & "\autoexp.aip")
                 WriteAutoExp(Path)
                 RaiseEvent WriteLog(MyPlugins(i).VersionName & ": " & Path & "\autoexp.aip")
-                RaiseEvent WriteSetupIni("COMPONENTS", "AI" & MyPlugins(i).VersionNr & "", "1")
+                RaiseEvent WriteSetupIni("COMPONENTS", "AI" & MyPlugins(i).VersionNr, "1")
                 RaiseEvent WriteSetupIni("COMPONENTS", "AI" & MyPlugins(i).VersionNr & "_PLUGIN_DIR", Path)
                 RaiseEvent PluginInstalled(MyPlugins(i).VersionName)
             Else

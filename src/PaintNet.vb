@@ -76,7 +76,7 @@ Public Class PaintNet
                 HelperClass.ExtractRessources("CorunInstall.PNCoRun.dll", Path & "\PNCoRun.dll")
                 WriteIni(Path)
                 RaiseEvent WriteLog(MyPlugins(i).VersionName & ": " & Path & "\PNCoRun.dll")
-                RaiseEvent WriteSetupIni("COMPONENTS", "PaintNet" & MyPlugins(i).VersionNr & "", "1")
+                RaiseEvent WriteSetupIni("COMPONENTS", "PaintNet" & MyPlugins(i).VersionNr, "1")
                 RaiseEvent WriteSetupIni("COMPONENTS", "PaintNet" & MyPlugins(i).VersionNr & "_PLUGIN_DIR", Path)
                 RaiseEvent PluginInstalled(MyPlugins(i).VersionName)
             Else
