@@ -47,8 +47,6 @@ Public Class PaintNet
 
     Private Sub SearchPluginPath()
         Dim buf As String = ""
-        Dim Effekt As String = ""
-        Dim Language As String = ""
         Dim i As Integer
 
         For i = 0 To MyPlugins.Length - 1
